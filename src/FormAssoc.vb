@@ -162,8 +162,7 @@ Public Class FormAssoc
 				doesExtExist = True
 			End If
 		Catch ex As Exception
-			Dim myErr As String = ex.Message
-			If myErr = "Object reference not set to an instance of an object." Then
+			If TypeOf ex Is NullReferenceException Then
 				doesExtExist = False
 			Else
 				MsgBox("Can't Verify Extension: " & thisExtString & vbCr & ex.Message)

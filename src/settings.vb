@@ -394,6 +394,7 @@ Public Class Settings
             Throw ex
         End Try
         xml = results
+        appSettingsElement = xml.SelectSingleNode("config")
         dirty = False
     End Sub
 
