@@ -16,8 +16,7 @@ Friend Class FormWebPad
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        ' MruList merges its Recent Files item into the one it is handed, but Mono's MergeMenu
-        ' copies the items once, so that item stays out of the menu and menuList itself goes in.
+        ' Mono's MergeMenu copies MruList's items once, so the menu shows menuList itself, not the item handed in.
         Mru = New TorteTix.MruList(New MenuItem)
         mnuFile.MenuItems.Add(mnuRecentSeparator.Index + 1, Mru.menuList)
     End Sub
