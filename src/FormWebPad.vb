@@ -80,7 +80,6 @@ Friend Class FormWebPad
 
     ' modMain.ActiveRichTextBox is always the selected tab's box.
     Private Sub ShowActive()
-        If Tabs.SelectedTab Is Nothing Then Tabs.SelectedIndex = 0
         ActiveRichTextBox = Tabs.SelectedTab.Controls(0)
     End Sub
 
@@ -127,10 +126,11 @@ Friend Class FormWebPad
 
     Private Sub mnuClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuClose.Click
         Dim page As TabPage = Tabs.SelectedTab
-        ' Mono leaves the page selected after a removal blank, so the next page is selected first.
-        If Tabs.TabPages.Count > 1 Then Tabs.SelectedIndex = If(Tabs.SelectedIndex = 0, 1, Tabs.SelectedIndex - 1)
+        ' Mono leaves the page selected after a removal blank, and fails when the last page goes,
+        ' so another page is selected first: a new untitled one in place of the last.
+        If Tabs.TabPages.Count = 1 Then NewDocument(Nothing) Else Tabs.SelectedIndex = If(Tabs.SelectedIndex = 0, 1, Tabs.SelectedIndex - 1)
         page.Dispose()
-        If Tabs.TabPages.Count = 0 Then NewDocument(Nothing) Else ShowActive()
+        ShowActive()
     End Sub
 
     Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuExit.Click

@@ -71,6 +71,13 @@ Public Class EditorTests
             Assert.Equal(1, form.Tabs.TabCount)
             Assert.Equal("Untitled", form.Tabs.SelectedTab.Text)
             Assert.Same(BoxOf(form.Tabs.SelectedTab), ActiveRichTextBox)
+
+            Dim last As RichTextBox = ActiveRichTextBox
+            last.Focus()
+            form.mnuClose.PerformClick()
+            Assert.Equal(1, form.Tabs.TabCount)
+            Assert.NotSame(last, ActiveRichTextBox)
+            Assert.Same(BoxOf(form.Tabs.SelectedTab), ActiveRichTextBox)
         End Using
     End Sub
 
