@@ -276,8 +276,9 @@ Public Class FormAssoc
 
 			If Not doesExtExist(TypeString & "\shell\open\command") Then
 				thisCommandKey = thisOpenCmd.CreateSubKey("command")
-				' %1 is replaced by the file path when Windows runs the command.
-				thisCommandKey.SetValue("", System.Windows.Forms.Application.ExecutablePath.ToString & " %1")
+				' %1 is replaced by the file path when Windows runs the command; both are quoted so a
+				' path with spaces stays one argument.
+				thisCommandKey.SetValue("", """" & System.Windows.Forms.Application.ExecutablePath.ToString & """ ""%1""")
 				thisCommandKey.Flush()
 			End If
 
@@ -288,7 +289,7 @@ Public Class FormAssoc
 
 			If Not doesExtExist(TypeString & "\shell\edit\command") Then
 				thisCommandKey = thisEditCmd.CreateSubKey("command")
-				thisCommandKey.SetValue("", System.Windows.Forms.Application.ExecutablePath.ToString & " %1")
+				thisCommandKey.SetValue("", """" & System.Windows.Forms.Application.ExecutablePath.ToString & """ ""%1""")
 				thisCommandKey.Flush()
 			End If
 		End If
@@ -302,18 +303,22 @@ Public Class FormAssoc
 		While Not TypeIndex = FileTypes.Count
 			thisType = CType(FileTypes(TypeIndex), FileType)
 			' An extension is changed only when it is both checked and flagged 1 in
-			' extensionsToAdd. Registry errors are ignored.
+			' extensionsToAdd. A registry error is shown and the next extension is tried.
 			If thisType.associate = True Then
 				If thisType.fUseOpenCmd = True Then
 					Try
 						Dim thisExt As RegistryKey = Registry.ClassesRoot.OpenSubKey("." & thisType.fExt, True)
 						' The current ProgID is saved before the default value is overwritten.
-						' After the overwrite, getExtName would return MyType instead.
-						thisExt.SetValue("PreviousAssociation", getExtName(thisType.fExt))
-						thisExt.Flush()
+						' After the overwrite, getExtName would return MyType instead, so it is
+						' not saved again when the extension already points here.
+						If getExtName(thisType.fExt) <> MyType Then
+							thisExt.SetValue("PreviousAssociation", getExtName(thisType.fExt))
+							thisExt.Flush()
+						End If
 						thisExt.SetValue("", MyType)
 						thisExt.Flush()
 					Catch ex As Exception
+						MsgBox("Can't Associate: " & thisType.fExt & vbCr & ex.Message)
 					End Try
 				Else
 					'Use Open Cmd Off
@@ -322,8 +327,8 @@ Public Class FormAssoc
 			txtDebug.AppendText(thisType.fExt & "  | A: " & thisType.associate & " Opn: " & thisType.fUseOpenCmd & vbCr)
 			TypeIndex += 1
 		End While
-		' The list is rebuilt from the registry, so every associate flag goes back to False.
-		SetFileTypes()
+		' The list is reloaded from the registry, so every associate flag and check goes back to False.
+		LoadListbox()
 	End Function
 	Public Sub setPreviousAssociation(ByVal previousCmd As String, ByVal extString As String)
 		Dim UseType As FileType

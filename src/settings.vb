@@ -76,7 +76,7 @@ Public Class Settings
                     xml.DocumentElement.AppendChild(appSettingsElement)
                 End If
 
-            Catch ex As FileLoadException
+            Catch ex As Exception
                 ' End stops the whole application after the message, so no caller sees a
                 ' half-built Settings.
                 MsgBox("Unable to load configurations file" & Chr(13) & ex.ToString(), MsgBoxStyle.Critical, "Error")
@@ -104,7 +104,7 @@ Public Class Settings
                     ' first Save writes it to configFileName in the user folder and leaves
                     ' default.cfg untouched.
                     dirty = True
-                Catch ex As FileLoadException
+                Catch ex As Exception
                     MsgBox("Unable to load configurations file" & Chr(13) & ex.ToString(), MsgBoxStyle.Critical, "Error")
                     End
                 End Try

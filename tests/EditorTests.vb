@@ -107,6 +107,9 @@ Public Class EditorTests
             Assert.Equal(3, form.Tabs.TabCount)
             Assert.Equal(fileA, form.Tabs.SelectedTab.Tag)
             Assert.Equal("alpha", ActiveRichTextBox.Text)
+            Assert.EndsWith("a.txt", recent.MenuItems(0).Text)
+            Assert.EndsWith("b.txt", recent.MenuItems(1).Text)
+            Assert.False(recent.MenuItems(2).Visible)
         End Using
     End Sub
 End Class

@@ -30,12 +30,18 @@ Public Class FormAssocTests
             Assert.Equal("editor %1", assoc.txtAssocEdit.Text)
             assoc.btnApply.PerformClick()
         End Using
+        Using again As New FormAssoc
+            again.Show()
+            again.ExtListBox.SelectedItem = "txt"
+            again.ExtListBox.SetItemChecked(again.ExtListBox.SelectedIndex, True)
+            again.btnApply.PerformClick()
+        End Using
 
         Dim progId As String = New AppInfo().Title & ".Text"
         Dim txt As RegistryKey = Registry.ClassesRoot.OpenSubKey(".txt")
         Assert.Equal(progId, txt.GetValue(""))
         Assert.Equal("txtfile", txt.GetValue("PreviousAssociation"))
-        Assert.Equal(Application.ExecutablePath & " %1", Registry.ClassesRoot.OpenSubKey(progId & "\shell\open\command").GetValue(""))
+        Assert.Equal("""" & Application.ExecutablePath & """ ""%1""", Registry.ClassesRoot.OpenSubKey(progId & "\shell\open\command").GetValue(""))
         Dim html As RegistryKey = Registry.ClassesRoot.OpenSubKey(".html")
         Assert.Equal("htmlfile", html.GetValue(""))
         Assert.Null(html.GetValue("PreviousAssociation"))

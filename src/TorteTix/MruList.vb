@@ -166,8 +166,11 @@ Namespace TorteTix
             ' If the file is already at the top of the list, take no action
             If lastFile <> newFile Then
 
+                ' Move an entry already on the list to the top, and keep only five
+                mruFileList.Remove(newFile)
                 ' Add to file using  mruList array
                 mruFileList.Add(newFile)
+                If mruFileList.Count > 5 Then mruFileList.RemoveAt(0)
                 ' Update  mruMenu with names matching  mruList 
                 performMru()
             Else
