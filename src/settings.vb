@@ -19,18 +19,18 @@ Public Class Settings
 #Region " Singleton "
 
     'Implement as singleton.
-    Private Shared asm As Settings
+    Private Shared instance As Settings
     ''' <summary>
     ''' Created on first access, so the file loading in the constructor, and any exit on
     ''' failure, happens then.
     ''' </summary>
     Public Shared ReadOnly Property Manager() As Settings
         Get
-            If asm Is Nothing Then
-                asm = New Settings
-                Return asm
+            If instance Is Nothing Then
+                instance = New Settings
+                Return instance
             Else
-                Return asm
+                Return instance
             End If
         End Get
     End Property
@@ -163,7 +163,7 @@ Public Class Settings
         End Get
         Set(ByVal Value As String)
             ' An empty category name falls back to AppSettings, so Cat is never empty.
-            If Value = "" Then Value = C
+            If Value = "" Then Value = DefaultCategory
             Cat = Value
         End Set
 
@@ -266,15 +266,13 @@ Public Class Settings
     ''' <param name="KeyValue">The attribute to evaluate.</param>
     ''' <param name="newValue">The value to store if the value changes.</param>
     Public Sub AddValue(ByVal keyName As String, ByVal keyValue As String, ByVal newValue As String)
-        Dim CatExistsBool As Boolean = True
         ' A missing category is created before the key is added to it.
-        If CatExists = CatExistsBool Then
+        If CatExists Then
             If Me.KeyExists(keyName) Then
                 Dim element As XmlElement = GetElement(keyName)
-                Dim strTemp As String = GetValue(keyName, keyValue)
 
                 'Check if it already exists
-                If Me.ValueExists(keyName, keyValue, newValue) = CatExistsBool Then Exit Sub
+                If Me.ValueExists(keyName, keyValue, newValue) Then Exit Sub
 
                 'Otherwise add it
                 element.SetAttribute(keyValue, newValue.Trim)
@@ -297,12 +295,11 @@ Public Class Settings
     ''' <param name="catValue">The KeyCatagory to add.</param>
     ''' <param name="newValue">The value to set it to.</param>
     Public Sub AddCatValue(ByVal catValue As String, ByVal newValue As String)
-        Dim CatExistsBool As Boolean = True
         Dim keyCat As XmlElement
-        If CatExists = CatExistsBool Then
+        If CatExists Then
             keyCat = GetCatagory()
             'Check if it already exists
-            If Me.CatValueExists(catValue, newValue) = CatExistsBool Then Exit Sub
+            If Me.CatValueExists(catValue, newValue) Then Exit Sub
             keyCat.SetAttribute(catValue, newValue.Trim)
             dirty = True
         Else
@@ -440,10 +437,9 @@ Public Class Settings
     ''' </summary>
     ''' <returns>The XmlElement for the CatVal object</returns>
     Private Function GetCatagory() As XmlElement
-        Dim CatExistBool As Boolean = True
         ' Same fallback as the Category setter, in case Cat was emptied.
-        If Cat = "" Then Cat = C
-        If CatExists = CatExistBool Then
+        If Cat = "" Then Cat = DefaultCategory
+        If CatExists Then
             Return CType(appSettingsElement.SelectSingleNode(Cat), XmlElement)
         Else
             CreateCatagory()
@@ -474,8 +470,8 @@ Public Class Settings
     ''' <summary>
     ''' Every key lookup and change acts on the category named here until Category is set.
     ''' </summary>
-    Private Cat As String = C
-    Private Const C As String = "AppSettings"
+    Private Cat As String = DefaultCategory
+    Private Const DefaultCategory As String = "AppSettings"
     ''' <summary>
     ''' Set by every change, cleared by Save and AbandonChanges.
     ''' </summary>
