@@ -26,7 +26,6 @@ Public Class FormAssoc
 	Private Function getFileType(ByVal extString As String) As FileType
 		Dim UseType As FileType
 		Dim FileTypeIndex As Integer
-		Dim WhichExt As String = ""
 		While Not FileTypeIndex = FileTypes.Count
 			UseType = CType(FileTypes(FileTypeIndex), FileType)
 			If UseType.fExt = extString Then
@@ -51,8 +50,6 @@ Public Class FormAssoc
 	End Function
 
 	Private Function getFileName(ByVal extString As String) As String
-		Dim thisExtensionKey, myCommand As RegistryKey
-		Dim myExtName As String = "." & extString
 		Dim thisExtName As String = getExtName(extString)
 		Dim thisFilename As String
 
@@ -72,9 +69,7 @@ Public Class FormAssoc
 	End Function
 
 	Private Function getFileOpenCmd(ByVal extString As String) As String
-		Dim thisExtensionKey, myCommand As RegistryKey
 		Dim thisCommand As String
-		Dim newExt As String = "." & CType(ExtListBox.SelectedItem, String)
 		Dim thisExtName As String = getExtName(extString)
 		If doesCmdExist(extString, "open") Then
 			Try
@@ -90,9 +85,7 @@ Public Class FormAssoc
 		End If
 	End Function
 	Private Function getFileEditCmd(ByVal extString As String) As String
-		Dim thisExtensionKey, myCommand As RegistryKey
 		Dim thisCommand As String
-		Dim newExt As String = "." & CType(ExtListBox.SelectedItem, String)
 		Dim thisExtName As String = getExtName(extString)
 		If doesCmdExist(extString, "edit") Then
 			Try
@@ -127,8 +120,6 @@ Public Class FormAssoc
 		Dim doesexist As Boolean = False
 		Dim extName As String = getExtName(extstring)
 		Try
-			Dim thisExtensionKey As RegistryKey
-			Dim thisCommandKey As RegistryKey
 			Dim thisCommand As String
 			Dim cmdIndex As Integer = 0
 			' Shell verbs are the subkey names under ProgID\shell. A ProgID without a shell key
@@ -154,7 +145,6 @@ Public Class FormAssoc
 		Dim thisExtString As String = "." & extString
 		Try
 			Dim thisDefaultValue As String = "HKEY_CLASSES_ROOT\"
-			Dim thisValueResult As String
 			Dim thisGetExtensionKey As RegistryKey = Registry.ClassesRoot.OpenSubKey(thisExtString)
 			' OpenSubKey returns Nothing for a missing key, so reading .Name throws. The Catch
 			' below maps that case to False without a message box.
@@ -209,10 +199,8 @@ Public Class FormAssoc
 
 	Private Function SetFileTypes()
 		FileTypes.Clear()
-		Dim fileExtension As String
 		Dim exts As ArrayList = extensionsToAdd()
 		Dim extIndex As Integer
-		Dim doesitexistflag As Boolean = True 'doesExtExist returns a bool that is compared to this flag: [true] = add / [false] = don't
 		Dim thisFileType As New FileType
 		Dim extStr As String
 		While Not extIndex = exts.Count
@@ -223,10 +211,10 @@ Public Class FormAssoc
 			extStr = extStr.Substring(2)
 			' Only extensions registered under HKCR are added, so the list can be shorter than
 			' extensionsToAdd.
-			If doesExtExist(extStr) = doesitexistflag Then
+			If doesExtExist(extStr) Then
 				thisFileType.fExt = extStr
 
-				If doesExtExist(extStr) = doesitexistflag Then
+				If doesExtExist(extStr) Then
 					thisFileType.fExistsOnSys = True
 					thisFileType.fName = getFileName(extStr)
 					thisFileType.fPrevious = getFilePrev(extStr)
@@ -333,7 +321,6 @@ Public Class FormAssoc
 	Public Sub setPreviousAssociation(ByVal previousCmd As String, ByVal extString As String)
 		Dim UseType As FileType
 		Dim FileTypeIndex As Integer
-		Dim WhichExt As String = ""
 		While Not FileTypeIndex = FileTypes.Count
 			UseType = CType(FileTypes(FileTypeIndex), FileType)
 			If UseType.fExt = extString Then
@@ -349,7 +336,6 @@ Public Class FormAssoc
 	Private Function setAssociate(ByVal extString As String, ByVal checked As Boolean)
 		Dim UseType As FileType
 		Dim FileTypeIndex As Integer
-		Dim WhichExt As String = ""
 		While Not FileTypeIndex = FileTypes.Count
 			UseType = CType(FileTypes(FileTypeIndex), FileType)
 			If UseType.fExt = extString Then
