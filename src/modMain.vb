@@ -259,7 +259,7 @@ Module modMain
             Try
                 If Not oMutex Is Nothing Then
                     oMutex.ReleaseMutex()
-                    CType(oMutex, System.IDisposable).Dispose()
+                    oMutex.Dispose()
                     oMutex = Nothing
                 End If
             Catch
@@ -425,7 +425,7 @@ Module modMain
             ' other instances can find it.
             Try
 
-                SetProp(CType(frm.Handle.ToInt32(), Integer), _
+                SetProp(frm.Handle.ToInt32(), _
                         _mcThisAppID + "_APPLICATION", 1)
 
             Catch
@@ -434,32 +434,31 @@ Module modMain
         End Sub
 
 
-        Private Shared Sub MainForm_WndProc(ByVal sender As Message, _
-                                            ByRef e As Boolean) Handles MainForm.WndProc
+        Private Shared Sub MainForm_WndProc(ByVal m As Message, _
+                                            ByRef handled As Boolean) Handles MainForm.WndProc
             Dim b() As Byte
-            Select Case sender.Msg
+            Select Case m.Msg
                 Case WM_COPYDATA
                     Try
-                        Dim CD As COPYDATASTRUCT = CType(sender.GetLParam( _
+                        Dim CD As COPYDATASTRUCT = CType(m.GetLParam( _
                             GetType(COPYDATASTRUCT)), COPYDATASTRUCT)
 
                         ReDim b(CD.cbData)
 
                         Dim lpData As New System.IntPtr(CD.lpData)
-                        Dim hHGlobal As IntPtr = lpData
 
-                        Marshal.Copy(hHGlobal, b, 0, CD.cbData)
+                        Marshal.Copy(lpData, b, 0, CD.cbData)
                         Dim s As String = System.Text.Encoding.Default.GetString(b)
                         MainForm.HandleCommand(s)
-                        e = True
+                        handled = True
                     Catch
-                        e = False
+                        handled = False
                     Finally
                         b = Nothing
                     End Try
 
                 Case Else
-                    e = False
+                    handled = False
             End Select
         End Sub
 #End Region
@@ -469,7 +468,7 @@ Module modMain
             Event WndProc As _WndProc
             Sub HandleCommand(ByVal strCmd As String)
 
-            Delegate Sub _WndProc(ByVal sender As Message, ByRef e As Boolean)
+            Delegate Sub _WndProc(ByVal m As Message, ByRef handled As Boolean)
         End Interface
     End Class
 End Module
